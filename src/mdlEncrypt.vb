@@ -181,7 +181,8 @@ Module mdlEncrypt
             wmdStream.Close()
             wfiInStream.Close()
         Catch ex As Exception
-            '何もしない
+            '呼出し元へ通知する
+            Throw
         End Try
 
     End Sub
@@ -195,6 +196,7 @@ Module mdlEncrypt
     ''' <remarks>正常時復号文字列、異常時空文字</remarks>
     Public Function pb_strDecryptFile(ByVal prm_strFileName As String) As String
         pb_strDecryptFile = ""
+        Dim wfiInStream As FileStream = Nothing
         Try
             'DESを作成する
             '共有鍵と初期化ベクタを作成する
@@ -214,7 +216,6 @@ Module mdlEncrypt
             'CryptoStreamの作成
             'CryptoStreamからテキストを読み取る
             'CryptoStream、Streamを閉じる
-            Dim wfiInStream As FileStream
             Dim wmdTransform As ICryptoTransform
             Dim wsrTextStream As StreamReader
             wfiInStream = New FileStream(prm_strFileName, FileMode.Open, FileAccess.Read)
@@ -227,6 +228,9 @@ Module mdlEncrypt
             wfiInStream.Close()
         Catch ex As Exception
             pb_strDecryptFile = ""
+        Finally
+            '異常時もファイルを閉じる
+            If wfiInStream IsNot Nothing Then wfiInStream.Close()
         End Try
 
 
