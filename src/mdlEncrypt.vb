@@ -157,7 +157,7 @@ Module mdlEncrypt
             Dim wBytKey As Byte()
             Dim wmdStream As CryptoStream
             Dim wdes As DESCryptoServiceProvider
-            Dim wfiInStream As FileStream
+            Dim wfiOutStream As FileStream
             Dim wmdTransform As ICryptoTransform
             wfiStream = New FileStream(prm_strFileName, FileMode.Open, FileAccess.Read)
             ReDim wFiBytes(CInt(wfiStream.Length - 1))
@@ -173,13 +173,12 @@ Module mdlEncrypt
             'CryptoStreamの作成
             'CryptoStreamに書き込み
             'CryptoStream、Streamを閉じる
-            Dim filename As String = prm_strFileName
-            wfiInStream = New FileStream(prm_strOutFileName, FileMode.OpenOrCreate, FileAccess.Write)
+            wfiOutStream = New FileStream(prm_strOutFileName, FileMode.OpenOrCreate, FileAccess.Write)
             wmdTransform = wdes.CreateEncryptor()
-            wmdStream = New CryptoStream(wfiInStream, wmdTransform, CryptoStreamMode.Write)
+            wmdStream = New CryptoStream(wfiOutStream, wmdTransform, CryptoStreamMode.Write)
             wmdStream.Write(wFiBytes, 0, wFiBytes.Length)
             wmdStream.Close()
-            wfiInStream.Close()
+            wfiOutStream.Close()
         Catch ex As Exception
             '呼出し元へ通知する
             Throw
