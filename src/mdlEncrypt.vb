@@ -116,7 +116,7 @@ Module mdlEncrypt
         Dim newBytes(newSize - 1) As Byte
         Try
             If bytes.Length <= newSize Then
-                'num byte の方が num newBytes より短ければ、
+                'bytes の方が newBytes より短ければ、
                 'そのままコピーする
                 Dim i As Integer
                 For i = 0 To bytes.Length - 1
@@ -221,7 +221,7 @@ Module mdlEncrypt
             wmdTransform = wdes.CreateDecryptor()
             wisStream = New CryptoStream(wfiInStream, wmdTransform, CryptoStreamMode.Read)
             wsrTextStream = New StreamReader(wisStream, System.Text.Encoding.GetEncoding("sjis"))
-            pb_strDecryptFile = wsrTextStream.ReadToEnd().ToString
+            pb_strDecryptFile = wsrTextStream.ReadToEnd()
             wsrTextStream.Close()
             wisStream.Close()
             wfiInStream.Close()
